@@ -56,6 +56,7 @@ Public Class Form1
     ''' </summary>
     Sub getimageofhtml(wb As WebBrowser, Optional filename As String = "c:\temp", Optional imageformate As String = "png", Optional ByVal top As Integer = 0, Optional ByVal bottom As Integer = 0, Optional ByVal left As Integer = 0, Optional ByVal right As Integer = 0)
         Dim im As System.Drawing.Imaging.ImageFormat
+        filename = filename.Replace("\", IO.Path.DirectorySeparatorChar)
         ' Only the exact string "jpeg" selects JPEG. Any other value is encoded as PNG but is
         ' still used as the file extension.
         If imageformate = "jpeg" Then
@@ -100,6 +101,7 @@ Public Class Form1
             ' saving.
             If CheckBox1.Checked And IO.File.Exists(filename & n.ToString & "." & imageformate) Then IO.File.Delete(filename & n.ToString & "." & imageformate)
             bp.Save(filename & n.ToString & "." & imageformate, im)
+            totalheight = 0
         End If
         Do While totalheight >= h
             n = n + 1
