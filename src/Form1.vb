@@ -17,8 +17,8 @@ Public Class Form1
     Private Declare Function WritePrivateProfileString Lib "kernel32" _
             Alias "WritePrivateProfileStringA" _
     (ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, _
-    ByVal lpString As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+    <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
     ByVal lpFileName As String) As Integer
 
     Private Sub GetImage()
