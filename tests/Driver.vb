@@ -15,6 +15,16 @@ Module Driver
         Return form
     End Function
 
+    ' Starts a Form1, lets work use it, and closes it.
+    Sub Use(work As Action(Of Form1), Optional keepSettings As Boolean = False)
+        Dim form As Form1 = Start(keepSettings)
+        Try
+            work(form)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     ' Notes the text of each open message box and closes it with OK.
     Private Sub AnswerMessageBoxes(sender As Object, e As EventArgs)
         For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()

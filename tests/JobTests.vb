@@ -2,149 +2,125 @@
 Public Class JobTests
     <Fact>
     Sub StartShowsTheDefaultsAndOpensTheAddress()
-        Dim form As Form1 = Start()
-        Try
-            Assert.Equal("小鸟网页自动截图 1.1", form.Text)
-            Assert.Equal(Application.StartupPath & "\截图", form.TextBox_filedir.Text)
-            Assert.Equal("http://www.websnap.example", form.textWebURL.Text)
-            Assert.Equal({"0", "0", "0", "0"}, {form.TextBox_top.Text, form.TextBox_bottom.Text, form.TextBox_left.Text, form.TextBox_right.Text})
-            WaitLoaded(form)
-            Assert.Equal("http://www.websnap.example/", form.WebBrowser1.Url.AbsoluteUri)
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Assert.Equal("小鸟网页自动截图 1.1", form.Text)
+                Assert.Equal(Application.StartupPath & "\截图", form.TextBox_filedir.Text)
+                Assert.Equal("http://www.websnap.example", form.textWebURL.Text)
+                Assert.Equal({"0", "0", "0", "0"}, {form.TextBox_top.Text, form.TextBox_bottom.Text, form.TextBox_left.Text, form.TextBox_right.Text})
+                WaitLoaded(form)
+                Assert.Equal("http://www.websnap.example/", form.WebBrowser1.Url.AbsoluteUri)
+            End Sub)
     End Sub
 
     <Fact>
     Sub EnterAndTheOpenButtonLoadThePageAndABlankAddressLoadsAboutBlank()
-        Dim form As Form1 = Start()
-        Try
-            form.textWebURL.Text = Page("By Enter", 1)
-            Raise(form.textWebURL, "OnKeyUp", New KeyEventArgs(Keys.Enter))
-            WaitLoaded(form)
-            Assert.Equal("By Enter", form.WebBrowser1.DocumentTitle)
-            Open(form, Page("By button", 1))
-            Assert.Equal("By button", form.WebBrowser1.DocumentTitle)
-            Open(form, " ")
-            Assert.Equal("about:blank", form.WebBrowser1.Url.AbsoluteUri)
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                form.textWebURL.Text = Page("By Enter", 1)
+                Raise(form.textWebURL, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                WaitLoaded(form)
+                Assert.Equal("By Enter", form.WebBrowser1.DocumentTitle)
+                Open(form, Page("By button", 1))
+                Assert.Equal("By button", form.WebBrowser1.DocumentTitle)
+                Open(form, " ")
+                Assert.Equal("about:blank", form.WebBrowser1.Url.AbsoluteUri)
+            End Sub)
     End Sub
 
     <Fact>
     Sub ALoadedPageGivesItsSizeAndATitleWithoutForbiddenCharacters()
-        Dim form As Form1 = Start()
-        Try
-            Open(form, Page("a/b:c*d?e|f""g\h&lt;i&gt;", 2))
-            Assert.Equal("abcdefghi", form.TextBox_filename.Text)
-            Assert.True(CInt(form.Lab_webwidth.Text) > 0)
-            Dim shortHeight As Integer = CInt(form.Lab_height.Text)
-            Open(form, Page("Long", 200))
-            Assert.True(CInt(form.Lab_height.Text) > shortHeight)
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Open(form, Page("a/b:c*d?e|f""g\h&lt;i&gt;", 2))
+                Assert.Equal("abcdefghi", form.TextBox_filename.Text)
+                Assert.True(CInt(form.Lab_webwidth.Text) > 0)
+                Dim shortHeight As Integer = CInt(form.Lab_height.Text)
+                Open(form, Page("Long", 200))
+                Assert.True(CInt(form.Lab_height.Text) > shortHeight)
+            End Sub)
     End Sub
 
     <Fact>
     Sub CaptureSavesNumberedPngStripsInANewFolder()
-        Dim form As Form1 = Start()
-        Try
-            Open(form, Page("Strips", 300))
-            Dim folder As String = Path.Combine(NewFolder(), "新 folder")
-            form.TextBox_filedir.Text = folder
-            form.TextBox_left.Text = "10"
-            form.TextBox_right.Text = "20"
-            form.Button1.PerformClick()
-            Dim w As Integer = form.WebBrowser1.ClientRectangle.Width - 18 - 30
-            Dim h As Integer = form.WebBrowser1.ClientRectangle.Height - 18
-            Assert.False(File.Exists(Path.Combine(folder, "Strips3.png")))
-            Using first As New Bitmap(Path.Combine(folder, "Strips1.png")), second As New Bitmap(Path.Combine(folder, "Strips2.png"))
-                Assert.Equal(Imaging.ImageFormat.Png, first.RawFormat)
-                Assert.Equal(New Size(w, h), first.Size)
-                Assert.Equal(New Size(w, form.WebBrowser1.Height - h), second.Size)
-                ' The page was scrolled before the second strip was copied: it is not the first one's bottom.
-                Assert.Contains(Enumerable.Range(0, w * second.Height), Function(i) second.GetPixel(i Mod w, i \ w) <> first.GetPixel(i Mod w, h - second.Height + i \ w))
-            End Using
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Open(form, Page("Strips", 300))
+                Dim folder As String = Path.Combine(NewFolder(), "新 folder")
+                form.TextBox_filedir.Text = folder
+                form.TextBox_left.Text = "10"
+                form.TextBox_right.Text = "20"
+                form.Button1.PerformClick()
+                Dim w As Integer = form.WebBrowser1.ClientRectangle.Width - 18 - 30
+                Dim h As Integer = form.WebBrowser1.ClientRectangle.Height - 18
+                Assert.False(File.Exists(Path.Combine(folder, "Strips3.png")))
+                Using first As New Bitmap(Path.Combine(folder, "Strips1.png")), second As New Bitmap(Path.Combine(folder, "Strips2.png"))
+                    Assert.Equal(Imaging.ImageFormat.Png, first.RawFormat)
+                    Assert.Equal(New Size(w, h), first.Size)
+                    Assert.Equal(New Size(w, form.WebBrowser1.Height - h), second.Size)
+                    ' The page was scrolled before the second strip was copied: it is not the first one's bottom.
+                    Assert.Contains(Enumerable.Range(0, w * second.Height), Function(i) second.GetPixel(i Mod w, i \ w) <> first.GetPixel(i Mod w, h - second.Height + i \ w))
+                End Using
+            End Sub)
     End Sub
 
     <Fact>
     Sub CaptureWithTopAndBottomMarginsSavesOneShorterStrip()
-        Dim form As Form1 = Start()
-        Try
-            Open(form, Page("Margins", 300))
-            Dim folder As String = NewFolder()
-            form.TextBox_filedir.Text = folder
-            form.TextBox_top.Text = "100"
-            form.TextBox_bottom.Text = "50"
-            form.Button1.PerformClick()
-            Assert.False(File.Exists(Path.Combine(folder, "Margins2.png")))
-            Using strip As New Bitmap(Path.Combine(folder, "Margins1.png"))
-                Assert.Equal(form.WebBrowser1.Height - 150, strip.Height)
-            End Using
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Open(form, Page("Margins", 300))
+                Dim folder As String = NewFolder()
+                form.TextBox_filedir.Text = folder
+                form.TextBox_top.Text = "100"
+                form.TextBox_bottom.Text = "50"
+                form.Button1.PerformClick()
+                Assert.False(File.Exists(Path.Combine(folder, "Margins2.png")))
+                Using strip As New Bitmap(Path.Combine(folder, "Margins1.png"))
+                    Assert.Equal(form.WebBrowser1.Height - 150, strip.Height)
+                End Using
+            End Sub)
     End Sub
 
     <Fact>
     Sub CaptureAsJpegReplacesAnOldFile()
-        Dim form As Form1 = Start()
-        Try
-            Open(form, Page("Jpeg", 300))
-            Dim folder As String = NewFolder()
-            File.WriteAllText(Path.Combine(folder, "Jpeg1.jpeg"), "old")
-            form.TextBox_filedir.Text = folder & "\"
-            form.RadioButton_jpeg.Checked = True
-            form.CheckBox1.Checked = True
-            form.Button1.PerformClick()
-            For Each strip As String In {"Jpeg1.jpeg", "Jpeg2.jpeg"}
-                Using image As New Bitmap(Path.Combine(folder, strip))
-                    Assert.Equal(Imaging.ImageFormat.Jpeg, image.RawFormat)
-                End Using
-            Next
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Open(form, Page("Jpeg", 300))
+                Dim folder As String = NewFolder()
+                File.WriteAllText(Path.Combine(folder, "Jpeg1.jpeg"), "old")
+                form.TextBox_filedir.Text = folder & "\"
+                form.RadioButton_jpeg.Checked = True
+                form.CheckBox1.Checked = True
+                form.Button1.PerformClick()
+                For Each strip As String In {"Jpeg1.jpeg", "Jpeg2.jpeg"}
+                    Using image As New Bitmap(Path.Combine(folder, strip))
+                        Assert.Equal(Imaging.ImageFormat.Jpeg, image.RawFormat)
+                    End Using
+                Next
+            End Sub)
     End Sub
 
     <Fact>
     Sub CaptureRefusesWithoutAPageOrWithMarginsThatLeaveNothing()
-        Dim form As Form1 = Start()
-        Try
-            Dim folder As String = Path.Combine(NewFolder(), "shots")
-            form.TextBox_filedir.Text = folder
-            form.Button1.PerformClick()
-            Open(form, Page("Short", 3))
-            form.TextBox_bottom.Text = "x"
-            form.Button1.PerformClick()
-            form.TextBox_bottom.Text = form.Lab_height.Text
-            form.Button1.PerformClick()
-            Assert.Equal({"请等网页完全加载完毕", "输入数字", "上部间距和下部间距之和都大于网页高度了，你还剩下什么？"}, Messages.ToArray())
-            Assert.False(Directory.Exists(folder))
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Dim folder As String = Path.Combine(NewFolder(), "shots")
+                form.TextBox_filedir.Text = folder
+                form.Button1.PerformClick()
+                Open(form, Page("Short", 3))
+                form.TextBox_bottom.Text = "x"
+                form.Button1.PerformClick()
+                form.TextBox_bottom.Text = form.Lab_height.Text
+                form.Button1.PerformClick()
+                Assert.Equal({"请等网页完全加载完毕", "输入数字", "上部间距和下部间距之和都大于网页高度了，你还剩下什么？"}, Messages.ToArray())
+                Assert.False(Directory.Exists(folder))
+            End Sub)
     End Sub
 
     <Fact>
     Sub ALinkToANewWindowOpensInTheSameBrowser()
-        Dim form As Form1 = Start()
-        Try
-            Dim target As String = New Uri(Page("Target", 1)).AbsoluteUri
-            Open(form, Page("Links", 0, "<a href=""" & target & """ target=""_blank"">open</a>"))
-            Raise(form.WebBrowser1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 12, 12, 0))
-            Raise(form.WebBrowser1, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 12, 12, 0))
-            WaitLoaded(form)
-            Assert.Equal(target, form.WebBrowser1.Url.AbsoluteUri)
-            Assert.Equal(1, Application.OpenForms.Count)
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(form)
+                Dim target As String = New Uri(Page("Target", 1)).AbsoluteUri
+                Open(form, Page("Links", 0, "<a href=""" & target & """ target=""_blank"">open</a>"))
+                Raise(form.WebBrowser1, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 12, 12, 0))
+                Raise(form.WebBrowser1, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 12, 12, 0))
+                WaitLoaded(form)
+                Assert.Equal(target, form.WebBrowser1.Url.AbsoluteUri)
+                Assert.Equal(1, Application.OpenForms.Count)
+            End Sub)
     End Sub
 
     <Fact>
@@ -159,15 +135,12 @@ Public Class JobTests
         form.CheckBox1.Checked = False
         form.RadioButton_jpeg.Checked = True
         form.Close()
-        form = Start(keepSettings:=True)
-        Try
-            Assert.Equal({"1", "2", "3", "4", folder}, {form.TextBox_top.Text, form.TextBox_bottom.Text, form.TextBox_left.Text, form.TextBox_right.Text, form.TextBox_filedir.Text})
-            Assert.False(form.CheckBox1.Checked)
-            Assert.True(form.RadioButton_jpeg.Checked)
-            Assert.Equal("www.websnap.example", form.textWebURL.Text)
-        Finally
-            form.Close()
-        End Try
+        Use(Sub(restarted)
+                Assert.Equal({"1", "2", "3", "4", folder}, {restarted.TextBox_top.Text, restarted.TextBox_bottom.Text, restarted.TextBox_left.Text, restarted.TextBox_right.Text, restarted.TextBox_filedir.Text})
+                Assert.False(restarted.CheckBox1.Checked)
+                Assert.True(restarted.RadioButton_jpeg.Checked)
+                Assert.Equal("www.websnap.example", restarted.textWebURL.Text)
+            End Sub, keepSettings:=True)
     End Sub
 
     <Fact>
