@@ -9,7 +9,6 @@ Namespace Mono.WebKit
         Implements INavigation, IWindow
 
         Private control As Control
-        Private width As Integer
         Private page As New Page("about:blank", "")
         Private loads As Integer
         Private status As String = ""
@@ -27,7 +26,6 @@ Namespace Mono.WebKit
         End Function
 
         Public Overrides Sub Resize(width As Integer, height As Integer)
-            Me.width = width
             page.Layout(control.Font, width)
             control.Invalidate()
         End Sub
@@ -66,7 +64,7 @@ Namespace Mono.WebKit
         End Sub
 
         Public Sub Reload(options As ReloadOption) Implements INavigation.Reload
-            Go(page.Url)
+            Reload()
         End Sub
 
         Private Shared Function Read(uri As Uri) As String
@@ -86,7 +84,7 @@ Namespace Mono.WebKit
         Private Sub Show(load As Integer, url As String, html As String)
             If load <> loads Then Return ' a later navigation has replaced this one
             page = New Page(url, html)
-            page.Layout(control.Font, width)
+            page.Layout(control.Font, control.Width)
             control.Invalidate()
             OnLoadCommited(url)
             OnLoadFinished(url)
