@@ -79,9 +79,9 @@ Public Class Form1
         Dim ww, wh, totalheight As Integer
         ww = wb.Document.Window.Size.Width
         wh = wb.Document.Window.Size.Height
-        ' totalheight starts from the document window size, not the body scroll height shown in
-        ' Lab_height.
-        totalheight = wh
+        ' totalheight starts from the body scroll height shown in Lab_height; wh is the height of
+        ' the page's visible part.
+        totalheight = wb.Document.Body.ScrollRectangle.Height
         Dim bp As New Bitmap(w, h)
         Dim g As Graphics = Graphics.FromImage(bp)
         Dim n As Integer = 0
@@ -93,10 +93,14 @@ Public Class Form1
             totalheight = totalheight - bottom
         End If
         If totalheight < h Then
+            g.Dispose()
+            bp.Dispose()
             bp = New Bitmap(w, totalheight)
             g = Graphics.FromImage(bp)
             n = n + 1
-            g.CopyFromScreen(wb.PointToScreen(New System.Drawing.Point(left, 0)), New System.Drawing.Point(0, 0), New System.Drawing.Size(w, h))
+            ' A page too short to scroll down by the whole top margin shows the rest of the margin
+            ' above the rows to copy, which end within the visible part.
+            g.CopyFromScreen(wb.PointToScreen(New System.Drawing.Point(left, Math.Max(0, top - Math.Max(0, wb.Document.Body.ScrollRectangle.Height - wh)))), New System.Drawing.Point(0, 0), New System.Drawing.Size(w, totalheight))
             ' With the overwrite box checked, an existing file of the same name is deleted before
             ' saving.
             If CheckBox1.Checked And IO.File.Exists(filename & n.ToString & "." & imageformate) Then IO.File.Delete(filename & n.ToString & "." & imageformate)
@@ -109,17 +113,19 @@ Public Class Form1
             If CheckBox1.Checked And IO.File.Exists(filename & n.ToString & "." & imageformate) Then IO.File.Delete(filename & n.ToString & "." & imageformate)
             bp.Save(filename & n.ToString & "." & imageformate, im)
             totalheight = totalheight - h
-            ' Scroll positions are whole multiples of h, so each strip starts where the previous
-            ' one ended.
-            wb.Document.Window.ScrollTo(0, h * n)
+            ' Scroll positions step by h from the top margin, so each strip starts where the
+            ' previous one ended.
+            wb.Document.Window.ScrollTo(0, Math.Max(top, 0) + h * n)
         Loop
         If totalheight > 0 Then
+            g.Dispose()
+            bp.Dispose()
             bp = New Bitmap(w, totalheight)
             g = Graphics.FromImage(bp)
             n = n + 1
-            ' Copies the bottom totalheight rows of the visible area. With h = 787 and 300 rows
-            ' left, the source starts at y = 487.
-            g.CopyFromScreen(wb.PointToScreen(New System.Drawing.Point(left, h - totalheight)), New System.Drawing.Point(0, 0), New System.Drawing.Size(w, totalheight))
+            ' When the last scroll stopped at the end of the page, the totalheight rows left end
+            ' bottom rows above the foot of the visible part; otherwise they start at its top.
+            g.CopyFromScreen(wb.PointToScreen(New System.Drawing.Point(left, Math.Max(0, wh - Math.Max(bottom, 0) - totalheight))), New System.Drawing.Point(0, 0), New System.Drawing.Size(w, totalheight))
             If CheckBox1.Checked And IO.File.Exists(filename & n.ToString & "." & imageformate) Then IO.File.Delete(filename & n.ToString & "." & imageformate)
             bp.Save(filename & n.ToString & "." & imageformate, im)
             wb.Document.Window.ScrollTo(0, 0)

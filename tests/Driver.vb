@@ -53,6 +53,23 @@ Module Driver
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "websnap-" & Guid.NewGuid().ToString("N"))).FullName
     End Function
 
+    ' The rows of the strips name1.png, name2.png, … in a folder, top to bottom, each as the
+    ' colours of its left 300 pixels, where the page's text is.
+    Function Rows(folder As String, name As String) As List(Of String)
+        Dim all As New List(Of String)
+        Dim n As Integer = 1
+        Do While File.Exists(Path.Combine(folder, name & n & ".png"))
+            Using strip As New Bitmap(Path.Combine(folder, name & n & ".png"))
+                For row As Integer = 0 To strip.Height - 1
+                    Dim y As Integer = row
+                    all.Add(String.Join(",", Enumerable.Range(0, 300).Select(Function(x) strip.GetPixel(x, y).ToArgb())))
+                Next
+            End Using
+            n += 1
+        Loop
+        Return all
+    End Function
+
     ' Writes a page of the given title and number of paragraphs, and returns its path.
     Function Page(title As String, paragraphs As Integer, Optional body As String = "") As String
         Dim file As String = Path.Combine(NewFolder(), "page.html")

@@ -39,7 +39,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub CaptureSavesNumberedPngStripsInANewFolder()
+    Sub CaptureSavesNumberedPngStripsOfTheWholePageLessTheMargins()
         Use(Sub(form)
                 Open(form, Page("Strips", 300))
                 Dim folder As String = Path.Combine(NewFolder(), "新 folder")
@@ -49,30 +49,39 @@ Public Class JobTests
                 form.Button1.PerformClick()
                 Dim w As Integer = form.WebBrowser1.ClientRectangle.Width - 18 - 30
                 Dim h As Integer = form.WebBrowser1.ClientRectangle.Height - 18
-                Assert.False(File.Exists(Path.Combine(folder, "Strips3.png")))
-                Using first As New Bitmap(Path.Combine(folder, "Strips1.png")), second As New Bitmap(Path.Combine(folder, "Strips2.png"))
+                Using first As New Bitmap(Path.Combine(folder, "Strips1.png"))
                     Assert.Equal(Imaging.ImageFormat.Png, first.RawFormat)
                     Assert.Equal(New Size(w, h), first.Size)
-                    Assert.Equal(New Size(w, form.WebBrowser1.Height - h), second.Size)
-                    ' The page was scrolled before the second strip was copied: it is not the first one's bottom.
-                    Assert.Contains(Enumerable.Range(0, w * second.Height), Function(i) second.GetPixel(i Mod w, i \ w) <> first.GetPixel(i Mod w, h - second.Height + i \ w))
                 End Using
+                Dim full As List(Of String) = Rows(folder, "Strips")
+                Assert.Equal(CInt(form.Lab_height.Text), full.Count)
+                ' The page was scrolled before the second strip was copied.
+                Assert.NotEqual(full.Take(h), full.Skip(h).Take(h))
+                WaitLoaded(form) ' Mono reloads the page while the message box after a capture is open.
+                Dim cut As String = NewFolder()
+                form.TextBox_filedir.Text = cut
+                form.TextBox_top.Text = "100"
+                form.TextBox_bottom.Text = "50"
+                form.Button1.PerformClick()
+                Assert.Equal(full.Skip(100).Take(full.Count - 150), Rows(cut, "Strips"))
             End Sub)
     End Sub
 
     <Fact>
-    Sub CaptureWithTopAndBottomMarginsSavesOneShorterStrip()
+    Sub CaptureOfAShortPageWithTopAndBottomMarginsSavesOneStripWithoutThem()
         Use(Sub(form)
-                Open(form, Page("Margins", 300))
+                Open(form, Page("Margins", 30))
+                Dim plain As String = NewFolder()
+                form.TextBox_filedir.Text = plain
+                form.Button1.PerformClick()
+                Dim full As List(Of String) = Rows(plain, "Margins")
+                WaitLoaded(form) ' Mono reloads the page while the message box after a capture is open.
                 Dim folder As String = NewFolder()
                 form.TextBox_filedir.Text = folder
                 form.TextBox_top.Text = "100"
                 form.TextBox_bottom.Text = "50"
                 form.Button1.PerformClick()
-                Assert.False(File.Exists(Path.Combine(folder, "Margins2.png")))
-                Using strip As New Bitmap(Path.Combine(folder, "Margins1.png"))
-                    Assert.Equal(form.WebBrowser1.Height - 150, strip.Height)
-                End Using
+                Assert.Equal(full.Skip(100).Take(full.Count - 150), Rows(folder, "Margins"))
             End Sub)
     End Sub
 
