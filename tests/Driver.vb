@@ -70,6 +70,18 @@ Module Driver
         Return all
     End Function
 
+    ' Captures the page again into a new folder with top margin 100 and bottom margin 50, and checks
+    ' that the strips hold the rows of the margin-free capture full less those margins.
+    Sub CaptureAgainLessTopAndBottomMargins(form As Form1, full As List(Of String), name As String)
+        WaitLoaded(form) ' Mono reloads the page while the message box after a capture is open.
+        Dim folder As String = NewFolder()
+        form.TextBox_filedir.Text = folder
+        form.TextBox_top.Text = "100"
+        form.TextBox_bottom.Text = "50"
+        form.Button1.PerformClick()
+        Assert.Equal(full.Skip(100).Take(full.Count - 150), Rows(folder, name))
+    End Sub
+
     ' Writes a page of the given title and number of paragraphs, and returns its path.
     Function Page(title As String, paragraphs As Integer, Optional body As String = "") As String
         Dim file As String = Path.Combine(NewFolder(), "page.html")

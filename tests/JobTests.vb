@@ -57,13 +57,7 @@ Public Class JobTests
                 Assert.Equal(CInt(form.Lab_height.Text), full.Count)
                 ' The page was scrolled before the second strip was copied.
                 Assert.NotEqual(full.Take(h), full.Skip(h).Take(h))
-                WaitLoaded(form) ' Mono reloads the page while the message box after a capture is open.
-                Dim cut As String = NewFolder()
-                form.TextBox_filedir.Text = cut
-                form.TextBox_top.Text = "100"
-                form.TextBox_bottom.Text = "50"
-                form.Button1.PerformClick()
-                Assert.Equal(full.Skip(100).Take(full.Count - 150), Rows(cut, "Strips"))
+                CaptureAgainLessTopAndBottomMargins(form, full, "Strips")
             End Sub)
     End Sub
 
@@ -75,13 +69,7 @@ Public Class JobTests
                 form.TextBox_filedir.Text = plain
                 form.Button1.PerformClick()
                 Dim full As List(Of String) = Rows(plain, "Margins")
-                WaitLoaded(form) ' Mono reloads the page while the message box after a capture is open.
-                Dim folder As String = NewFolder()
-                form.TextBox_filedir.Text = folder
-                form.TextBox_top.Text = "100"
-                form.TextBox_bottom.Text = "50"
-                form.Button1.PerformClick()
-                Assert.Equal(full.Skip(100).Take(full.Count - 150), Rows(folder, "Margins"))
+                CaptureAgainLessTopAndBottomMargins(form, full, "Margins")
             End Sub)
     End Sub
 
