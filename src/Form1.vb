@@ -136,7 +136,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click_1(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        Dim angelheight, angelbottom, angelleft, angelright As Integer
+        Dim topMargin, bottomMargin, leftMargin, rightMargin As Integer
         Dim imageformate As String = "png"
         Dim fileadd As String = ""
         Try
@@ -147,28 +147,28 @@ Public Class Form1
                 Exit Sub
             End If
             If IsNumeric(TextBox_top.Text) Then
-                angelheight = CInt(TextBox_top.Text)
+                topMargin = CInt(TextBox_top.Text)
             Else
                 MsgBox("输入数字")
                 TextBox_top.Focus()
                 Exit Sub
             End If
             If IsNumeric(TextBox_bottom.Text) Then
-                angelbottom = CInt(TextBox_bottom.Text)
+                bottomMargin = CInt(TextBox_bottom.Text)
             Else
                 MsgBox("输入数字")
                 TextBox_bottom.Focus()
                 Exit Sub
             End If
             If IsNumeric(TextBox_left.Text) Then
-                angelleft = CInt(TextBox_left.Text)
+                leftMargin = CInt(TextBox_left.Text)
             Else
                 MsgBox("输入数字")
                 TextBox_left.Focus()
                 Exit Sub
             End If
             If IsNumeric(TextBox_right.Text) Then
-                angelright = CInt(TextBox_right.Text)
+                rightMargin = CInt(TextBox_right.Text)
             Else
                 MsgBox("输入数字")
                 TextBox_right.Focus()
@@ -177,12 +177,12 @@ Public Class Form1
 
             ' Compared against the body scroll height. For example, top 100 and bottom 100 on a
             ' page 150 high is rejected.
-            If angelheight + angelbottom >= CInt(Lab_height.Text) Then
+            If topMargin + bottomMargin >= CInt(Lab_height.Text) Then
                 MsgBox("上部间距和下部间距之和都大于网页高度了，你还剩下什么？")
                 Exit Sub
             End If
 
-            If angelleft + angelright >= CInt(Lab_webwidth.Text) Then
+            If leftMargin + rightMargin >= CInt(Lab_webwidth.Text) Then
                 MsgBox("左侧间距和右侧间距之和都大于网页高度了，你还剩下什么？")
                 Exit Sub
             End If
@@ -205,7 +205,7 @@ Public Class Form1
             ' Keeps the form above other windows so CopyFromScreen reads the page rather than
             ' whatever covers it. The Finally block clears it again if the capture throws.
             Me.TopMost = True
-            getimageofhtml(WebBrowser1, fileadd, imageformate, angelheight, angelbottom, angelleft, angelright)
+            getimageofhtml(WebBrowser1, fileadd, imageformate, topMargin, bottomMargin, leftMargin, rightMargin)
             Me.TopMost = False
             System.Threading.Thread.Sleep(500)
             System.Diagnostics.Process.Start(TextBox_filedir.Text)
