@@ -225,16 +225,16 @@ Public Class Form1
             End If
         End If
     End Sub
-    Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_top.Enter
+    Private Sub TextBox_top_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_top.Enter
         TextBox_top.SelectAll()
     End Sub
-    Private Sub TextBox2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_left.Enter
+    Private Sub TextBox_left_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_left.Enter
         TextBox_left.SelectAll()
     End Sub
-    Private Sub TextBox3_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_bottom.Enter
+    Private Sub TextBox_bottom_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_bottom.Enter
         TextBox_bottom.SelectAll()
     End Sub
-    Private Sub TextBox4_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_right.Enter
+    Private Sub TextBox_right_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox_right.Enter
         TextBox_right.SelectAll()
     End Sub
 
