@@ -24,7 +24,6 @@ Public Class Form1
     Private Sub GetImage()
         If WebBrowser1.Document Is Nothing Then Return
         Try
-            Dim Height As Integer = WebBrowser1.Document.Body.ScrollRectangle.Height
             Dim Width As Integer = WebBrowser1.Document.Body.ScrollRectangle.Width
             WebBrowser1.Width = Width
             Dim bitmap As New Bitmap(WebBrowser1.ClientRectangle.Width, WebBrowser1.ClientRectangle.Height)
@@ -76,8 +75,7 @@ Public Class Form1
         If left > 0 Then
             w = w - left
         End If
-        Dim ww, wh, totalheight As Integer
-        ww = wb.Document.Window.Size.Width
+        Dim wh, totalheight As Integer
         wh = wb.Document.Window.Size.Height
         ' totalheight starts from the body scroll height shown in Lab_height; wh is the height of
         ' the page's visible part.
@@ -366,8 +364,7 @@ Public Class Form1
 
     Public Sub DelValueINI(ByVal iniFileName As String, ByVal iniSection As String, ByVal iniKey As String)
         If Dir(iniFileName, vbNormal) <> "" Then
-            Dim sTmp As String = ""
-            WritePrivateProfileString(iniSection, iniKey, sTmp, iniFileName)
+            WritePrivateProfileString(iniSection, iniKey, "", iniFileName)
         End If
     End Sub
 
